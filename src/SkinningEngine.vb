@@ -43,8 +43,9 @@ Public Class SkinningEngine
         ' it ends with '\'
         file = xmlFile
         ' Keeps the trailing backslash, so "skins\blue\skin.xml" gives "skins\blue\". A path with
-        ' no backslash gives "", and file names resolve against the current directory.
-        skinDir = file.Substring(0, file.LastIndexOf("\") + 1)
+        ' no backslash gives "", and file names resolve against the current directory. Each
+        ' backslash becomes the platform's directory separator, so the bitmaps load outside Windows.
+        skinDir = file.Substring(0, file.LastIndexOf("\") + 1).Replace("\"c, System.IO.Path.DirectorySeparatorChar)
         xmld = New xmlParser(xmlFile)
         ' readImages builds paths from skinDir, so skinDir must be set before it runs.
         readSettings()

@@ -43,11 +43,11 @@ Public Class Config
             .WriteStartElement("width")
             ' Width and height come from the live main form, so the current window size is what
             ' gets saved.
-            .WriteString(CStr(mainLayout.mainForm.Width))
+            .WriteString(CStr(mainLayout.f_mainForm.Width))
             .WriteEndElement()
 
             .WriteStartElement("height")
-            .WriteString(CStr(mainLayout.mainForm.Height))
+            .WriteString(CStr(mainLayout.f_mainForm.Height))
             .WriteEndElement()
 
             .WriteStartElement("side")

@@ -10,8 +10,8 @@ Module listLayout
 
             ' The list is cut by the inset at each end. For example, a form height of 600 with
             ' inset 10 gives height 580 and top at form.Top + 10.
-            item_list.Height = mainLayout.mainForm.Height - (inset * 2)
-            item_list.Top = mainLayout.mainForm.Top + inset
+            item_list.Height = mainLayout.f_mainForm.Height - (inset * 2)
+            item_list.Top = mainLayout.f_mainForm.Top + inset
             item_panel.Height = item_list.Height - 2
             ' The panel keeps 1 pixel at the bar side and 3 at the far side. That is why Left is 1
             ' for left and 3 for right.
@@ -19,17 +19,17 @@ Module listLayout
             item_panel.Top = 1
 
             If side = "left" Then
-                item_list.Left = mainLayout.mainForm.Left + mainLayout.mainForm.Width
+                item_list.Left = mainLayout.f_mainForm.Left + mainLayout.f_mainForm.Width
                 item_panel.Left = 1
             ElseIf side = "right" Then
-                item_list.Left = mainLayout.mainForm.Left - item_list.Width
+                item_list.Left = mainLayout.f_mainForm.Left - item_list.Width
                 item_panel.Left = 3
             End If
         ElseIf side = "top" Or side = "bottom" Then
             Dim item_panel As Control = item_list.item_panel
 
-            item_list.Width = mainLayout.mainForm.Width - (inset * 2)
-            item_list.Left = mainLayout.mainForm.Left + inset
+            item_list.Width = mainLayout.f_mainForm.Width - (inset * 2)
+            item_list.Left = mainLayout.f_mainForm.Left + inset
             ' Horizontal bars take the list height from the config. CInt throws if the value is
             ' missing or not numeric.
             item_list.Height = CInt(configXML.val("list-height"))
@@ -38,10 +38,10 @@ Module listLayout
             item_panel.Left = 1
 
             If side = "top" Then
-                item_list.Top = mainLayout.mainForm.Top + mainLayout.mainForm.Height
+                item_list.Top = mainLayout.f_mainForm.Top + mainLayout.f_mainForm.Height
                 item_panel.Top = 1
             ElseIf side = "bottom" Then
-                item_list.Top = mainLayout.mainForm.Top - item_list.Height
+                item_list.Top = mainLayout.f_mainForm.Top - item_list.Height
                 item_panel.Top = 3
             End If
         End If
