@@ -72,7 +72,15 @@ Module listLayout
         item_list.last_height = item_list.Height
     End Sub
 
+    ''' <summary>
+    ''' Turns the list with the bar, as switchDimensions turns the bar: its width and height swap,
+    ''' stored and shown, so it keeps its depth away from the bar. updateListLayout then fits the
+    ''' panel and the length along the bar.
+    ''' </summary>
     Public Sub rotateItemList()
-
+        Dim list_width As String = configXML.val("list-width")
+        configXML.setVal("list-width", configXML.val("list-height"))
+        configXML.setVal("list-height", list_width)
+        item_list.Size = New Size(item_list.Height, item_list.Width)
     End Sub
 End Module

@@ -227,6 +227,8 @@ Public Class mainForm
                     If s_side = "top" Or s_side = "bottom" Then
                         general.configXML.setVal("inset", CStr(Me.Left), "")
                     End If
+                    insetChanged = False
+                    mainLayout.setInsetChecked()
                     listLayout.updateListLayout()
                 End If
             End If

@@ -10,7 +10,7 @@ Module mainLayout
         ' The config strings are converted to integers here. setImage then resizes the form to the
         ' rendered bitmap.
         f_mainForm.Size = New Size(width, height)
-        item_list.Width = width
+        item_list.Width = configXML.val("list-width")
         updateLayout()
     End Sub
 
