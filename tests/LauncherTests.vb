@@ -35,7 +35,6 @@ Public Class LauncherTests
         For i As Integer = 0 To settings.Length - 1 Step 2
             general.configXML.setVal(settings(i), settings(i + 1))
         Next
-        general.configXML = New Config(configFile)
         bar = New mainForm
         bar.Show()
         Application.DoEvents()
