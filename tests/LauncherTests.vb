@@ -5,7 +5,7 @@ Imports Launcher_2._1
 ''' <summary>
 ''' Starts the bar as MyApplication does, with the shipped config.xml and skin from the output
 ''' folder, and raises its events as a user does, with the cursor where the code reads it. Each
-''' test starts from the shipped files again; tests of one class run one at a time.
+''' test puts the shipped files back when it ends; tests of one class run one at a time.
 ''' </summary>
 Public Class LauncherTests
     Implements IDisposable
@@ -17,11 +17,6 @@ Public Class LauncherTests
     Private Shared ReadOnly screenArea As Rectangle = Screen.PrimaryScreen.WorkingArea
     Private Shared ReadOnly magenta As Integer = Color.FromArgb(255, 0, 255).ToArgb()
     Private bar As mainForm
-
-    Public Sub New()
-        IO.File.WriteAllText(configFile, shippedConfig)
-        IO.File.WriteAllText(skinFile, shippedSkin)
-    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Close()
