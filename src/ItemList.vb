@@ -113,7 +113,7 @@ Partial Public Class ItemList
                     End If
                 Else
                     Dim new_height
-                    new_height = mouse_down_y - Cursor.Position.Y
+                    new_height = mainLayout.f_mainForm.Top - Cursor.Position.Y
                     Dim min_height As Integer
                     min_height = item_height + 4
                     Dim max_height As Integer

@@ -20,8 +20,9 @@ Public Class Config
     End Function
 
     ''' <summary>
-    ''' The change goes only to the parser. writeConfig saves side, inset and skin from the parser,
-    ''' but takes width and height from the form, so setting those two here is not saved.
+    ''' The change goes only to the parser. writeConfig saves side, inset, skin and the list's
+    ''' height and width from the parser, but takes width and height from the form, so setting
+    ''' those two here is not saved.
     ''' </summary>
     Public Function setVal(ByVal name As String, ByVal value As String, Optional ByVal attribute As String = "") As Object
         xml.setVal(name, value, attribute)
@@ -60,6 +61,14 @@ Public Class Config
 
             .WriteStartElement("skin")
             .WriteString(Me.xml.readVal("skin"))
+            .WriteEndElement()
+
+            .WriteStartElement("list-height")
+            .WriteString(Me.xml.readVal("list-height"))
+            .WriteEndElement()
+
+            .WriteStartElement("list-width")
+            .WriteString(Me.xml.readVal("list-width"))
             .WriteEndElement()
 
             .WriteEndElement()

@@ -57,6 +57,7 @@ Public Class mainForm
     End Sub
 
     Private Sub mainForm_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+        mainLayout.g_mainForm.Dispose()
         mainLayout.g_mainForm = mainLayout.f_mainForm.CreateGraphics
         mainLayout.g_mainForm.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
         mainLayout.drawSearchString(searchText.getString())
@@ -141,11 +142,12 @@ Public Class mainForm
 
             Dim s_side As String = general.configXML.val("side")
 
-            ' These are the same 5-pixel end zones as MouseMove. A press there starts a resize;
-            ' anywhere else it starts a move.
-            If (s_side = "left" Or s_side = "right") And (e.Y < 5 Or e.Y > Me.Height - 5) Then
+            ' These are the same 5-pixel end zones as MouseMove. On a resizable skin a press there
+            ' starts a resize; anywhere else it starts a move.
+            Dim resizable As Boolean = general.skin.getVal("resizable") = "yes"
+            If resizable And (s_side = "left" Or s_side = "right") And (e.Y < 5 Or e.Y > Me.Height - 5) Then
                 mouseAction = "size"
-            ElseIf (s_side = "top" Or s_side = "bottom") And (e.X < 5 Or e.X > Me.Width - 5) Then
+            ElseIf resizable And (s_side = "top" Or s_side = "bottom") And (e.X < 5 Or e.X > Me.Width - 5) Then
                 mouseAction = "size"
                 Debug.WriteLine("Asdf")
             Else

@@ -155,11 +155,11 @@ Module mainLayout
     Friend Sub setInsetText()
         Dim side As String = configXML.val("side")
         If side = "top" Or side = "bottom" Then
-            f_mainForm.m_inset_left.Text = "Top"
-            f_mainForm.m_inset_right.Text = "Bottom"
-        ElseIf side = "left" Or side = "right" Then
             f_mainForm.m_inset_left.Text = "Left"
             f_mainForm.m_inset_right.Text = "Right"
+        ElseIf side = "left" Or side = "right" Then
+            f_mainForm.m_inset_left.Text = "Top"
+            f_mainForm.m_inset_right.Text = "Bottom"
             f_mainForm.Invalidate()
         End If
     End Sub

@@ -100,7 +100,9 @@ Public Class LauncherTests
     Public Sub TypedLettersAndDigitsAreDrawnOnTheBar()
         Start()
         Assert.True(Drawn(Color.White).IsEmpty)
+        Dim before As Graphics = mainLayout.g_mainForm
         Type(Keys.A)
+        Assert.Throws(Of ArgumentException)(Sub() before.MeasureString("A", bar.Font))
         Dim a As Rectangle = Drawn(Color.White)
         Assert.InRange(a.Left, 10, 14)
         Assert.InRange(a.Top + a.Height \ 2, 17, 23)
@@ -155,6 +157,13 @@ Public Class LauncherTests
         Assert.Equal("460", Saved("width"))
         Assert.Equal((screenArea.Width - 460) \ 2, bar.Left)
         Assert.Equal(452, general.item_list.Width)
+        Close()
+        IO.File.WriteAllText(skinFile, shippedSkin.Replace("<resizable>yes", "<resizable>no"))
+        Start("width", "400")
+        Dim left As Integer = bar.Left
+        Drag(bar, New Point(bar.Right - 2, 20), New Point(bar.Right + 58, 20))
+        Assert.Equal(New Rectangle(left + 60, 0, 400, 40), bar.Bounds)
+        Assert.Equal("400", Saved("width"))
     End Sub
 
     <Fact>
@@ -199,6 +208,8 @@ Public Class LauncherTests
         Assert.Equal(screenArea.Width - 400, bar.Left)
         Assert.True(bar.m_inset_right.Checked And Not bar.m_inset_left.Checked)
         Assert.Equal("right", Saved("inset"))
+        mainLayout.setInsetText()
+        Assert.Equal({"Left", "Right"}, {bar.m_inset_left.Text, bar.m_inset_right.Text})
         Drag(bar, New Point(bar.Left + 200, 20), New Point(bar.Left + 100, 20))
         Assert.False(bar.m_inset_left.Checked Or bar.m_inset_center.Checked Or bar.m_inset_right.Checked)
         bar.m_inset_center.PerformClick()
@@ -222,6 +233,12 @@ Public Class LauncherTests
         Drag(list, New Point(list.Left + 100, list.Bottom - 2), New Point(list.Left + 100, list.Top + 150))
         Assert.Equal(150, list.Height)
         Assert.Equal("150", Saved("list-height"))
+        Close()
+        Start("side", "bottom", "list-height", "250")
+        list = general.item_list
+        Drag(list, New Point(list.Left + 100, list.Top + 1), New Point(list.Left + 100, list.Top - 30))
+        Assert.Equal(280, list.Height)
+        Assert.Equal(bar.Top, list.Bottom)
     End Sub
 
     <Fact>
@@ -269,6 +286,7 @@ Public Class LauncherTests
         Assert.Equal(New Size(200, 392), general.item_list.Size)
         bar.m_side_bottom.PerformClick()
         bar.m_inset_right.PerformClick()
+        general.configXML.writeConfig()
         Close()
         Start()
         Assert.Equal(New Rectangle(screenArea.Width - 400, screenArea.Height - 40, 400, 40), bar.Bounds)
