@@ -147,12 +147,14 @@ Public Class SkinningEngine
         End If
         Dim newImage As Bitmap = New Bitmap(width, height)
         Dim g As Graphics = Graphics.FromImage(newImage)
-        ' tile the background image
-        For y As Integer = 0 To height Step tile.Height
-            For x As Integer = 0 To width Step tile.Width
-                g.DrawImage(tile, x, y)
+        ' tile the background image, if the skin's tile file was found
+        If Not tile Is Nothing Then
+            For y As Integer = 0 To height Step tile.Height
+                For x As Integer = 0 To width Step tile.Width
+                    g.DrawImage(tile, x, y)
+                Next
             Next
-        Next
+        End If
         ' overlay any additional images
         For Each d As skinImage In images
             Dim x As String = d.x
@@ -162,6 +164,7 @@ Public Class SkinningEngine
             Dim iy As Integer = getRelPos(y, "left", d.image, newImage)
             g.DrawImage(d.image, ix, iy)
         Next
+        g.Dispose()
         Return newImage
     End Function
 

@@ -14,7 +14,7 @@ Public Class Item
     Private Sub Item_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim g As Graphics
 
-        g = Me.CreateGraphics
+        g = e.Graphics
 
         g.DrawRectangle(Pens.Red, New Rectangle(3, 3, 32, 32))
     End Sub
