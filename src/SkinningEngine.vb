@@ -104,16 +104,16 @@ Public Class SkinningEngine
 
     ' setup a new search string font 
     Private Sub readSearchString()
-        Dim temp As Hashtable = xmld.readAttrs("search-string")
+        Dim attrs As Hashtable = xmld.readAttrs("search-string")
         ' All fields share one Try, so the first failure leaves the later fields unset.
         Try
-            searchString.font = temp.Item("font")
-            searchString.align = temp.Item("align")
-            searchString.size = temp.Item("size")
-            searchString.style = temp.Item("style")
-            searchString.color = temp.Item("color")
-            searchString.x = temp.Item("x")
-            searchString.y = temp.Item("y")
+            searchString.font = attrs.Item("font")
+            searchString.align = attrs.Item("align")
+            searchString.size = attrs.Item("size")
+            searchString.style = attrs.Item("style")
+            searchString.color = attrs.Item("color")
+            searchString.x = attrs.Item("x")
+            searchString.y = attrs.Item("y")
         Catch e As Exception
             Debug.WriteLine(e.ToString)
         End Try

@@ -23,7 +23,7 @@ Partial Class mainForm
     Friend WithEvents m_side_bottom As System.Windows.Forms.MenuItem
     Friend WithEvents m_side_left As System.Windows.Forms.MenuItem
     Friend WithEvents m_side_right As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents m_separator As System.Windows.Forms.MenuItem
     Friend WithEvents m_exit As System.Windows.Forms.MenuItem
     Friend WithEvents m_inset As System.Windows.Forms.MenuItem
     Friend WithEvents m_inset_left As System.Windows.Forms.MenuItem
@@ -40,12 +40,12 @@ Partial Class mainForm
         Me.m_inset_left = New System.Windows.Forms.MenuItem
         Me.m_inset_center = New System.Windows.Forms.MenuItem
         Me.m_inset_right = New System.Windows.Forms.MenuItem
-        Me.MenuItem2 = New System.Windows.Forms.MenuItem
+        Me.m_separator = New System.Windows.Forms.MenuItem
         Me.m_exit = New System.Windows.Forms.MenuItem
         '
         'right_click_menu
         '
-        Me.right_click_menu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.m_side, Me.m_inset, Me.MenuItem2, Me.m_exit})
+        Me.right_click_menu.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.m_side, Me.m_inset, Me.m_separator, Me.m_exit})
         '
         'm_side
         '
@@ -94,10 +94,10 @@ Partial Class mainForm
         Me.m_inset_right.Index = 2
         Me.m_inset_right.Text = "Right/Bottom"
         '
-        'MenuItem2
+        'm_separator
         '
-        Me.MenuItem2.Index = 2
-        Me.MenuItem2.Text = "-"
+        Me.m_separator.Index = 2
+        Me.m_separator.Text = "-"
         '
         'm_exit
         '

@@ -28,12 +28,12 @@ Public Class mainForm
 
     Sub mainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The mouse handlers read general.skin, so it has to exist before the form takes input.
-        general.skin = New skinningEngine(Application.StartupPath & "\skins\" & general.configXML.val("skin") & "\skin.xml")
+        general.skin = New SkinningEngine(Application.StartupPath & "\skins\" & general.configXML.val("skin") & "\skin.xml")
         mainLayout.setupLayout()
         general.item_list.Show()
 
     End Sub
-    Private Sub Form1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub mainForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
 
         If e.KeyCode = Keys.Back Then
             searchText.removeLastChar()
