@@ -39,15 +39,15 @@ Public Class mainForm
             searchText.removeLastChar()
         End If
 
-        ' Only top-row digit keys (48-57). Their KeyCode names are "D0" to "D9", so Substring(1)
+        ' Only top-row digit keys. Their KeyCode names are "D0" to "D9", so Substring(1)
         ' leaves the digit. Assigning a String to a Char keeps its first character.
-        If (e.KeyValue > 47 And e.KeyValue < 58) Then
+        If (e.KeyValue >= Keys.D0 And e.KeyValue <= Keys.D9) Then
             Dim tmp As Char = e.KeyCode.ToString().Substring(1)
             searchText.updateString(tmp)
         End If
 
-        ' Letter keys (65-90). KeyCode names are single capitals, so Shift makes no difference.
-        If (e.KeyValue > 64 And e.KeyValue < 91) Then
+        ' Letter keys. KeyCode names are single capitals, so Shift makes no difference.
+        If (e.KeyValue >= Keys.A And e.KeyValue <= Keys.Z) Then
             Dim tmp As Char = e.KeyCode.ToString()
             searchText.updateString(tmp)
         End If

@@ -83,7 +83,7 @@ Module mainLayout
 
         c = New clippingPath()
         ' Pure magenta marks the areas to cut out of the window.
-        c.ScanBitmap(f_mainForm.BackgroundImage, Color.FromArgb(255, 0, 255))
+        c.ScanBitmap(f_mainForm.BackgroundImage, Color.Magenta)
         c.ApplyScannedBitmap(f_mainForm.BackgroundImage)
         c.ApplyScannedBitmapSize(f_mainForm)
         c.ApplyScannedBitmapRegion(f_mainForm.Region)

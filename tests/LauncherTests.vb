@@ -15,7 +15,7 @@ Public Class LauncherTests
     Private Shared ReadOnly shippedConfig As String = IO.File.ReadAllText(configFile)
     Private Shared ReadOnly shippedSkin As String = IO.File.ReadAllText(skinFile)
     Private Shared ReadOnly screenArea As Rectangle = Screen.PrimaryScreen.WorkingArea
-    Private Shared ReadOnly magenta As Integer = Color.FromArgb(255, 0, 255).ToArgb()
+    Private Shared ReadOnly magenta As Integer = Color.Magenta.ToArgb()
     Private bar As mainForm
 
     Public Sub Dispose() Implements IDisposable.Dispose
