@@ -89,7 +89,7 @@ Partial Public Class ItemList
                     Dim min_height As Integer
                     min_height = item_height + 4
                     Dim max_height As Integer
-                    max_height = (items.Count + 0) * item_height + 4
+                    max_height = items.Count * item_height + 4
                     If new_height < min_height Then
                         new_height = min_height
                     ElseIf new_height > max_height Then
@@ -112,12 +112,12 @@ Partial Public Class ItemList
                         decreaseItemsVisible()
                     End If
                 Else
-                    Dim new_height
+                    Dim new_height As Integer
                     new_height = mainLayout.f_mainForm.Top - Cursor.Position.Y
                     Dim min_height As Integer
                     min_height = item_height + 4
                     Dim max_height As Integer
-                    max_height = (items.Count) * item_height + 4
+                    max_height = items.Count * item_height + 4
                     If new_height < min_height Then
                         new_height = min_height
                     ElseIf new_height > max_height Then

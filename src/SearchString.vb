@@ -3,7 +3,7 @@
 ''' order first typed.
 ''' </summary>
 Public Class SearchString
-    Private typedString As String = New String("")
+    Private typedString As String = ""
 
     Public Sub updateString(ByVal c As Char)
         ' only remember a letter once

@@ -157,11 +157,9 @@ Public Class SkinningEngine
         End If
         ' overlay any additional images
         For Each d As skinImage In images
-            Dim x As String = d.x
-            Dim y As String = d.y
             ' the canvas is horizontal for every side: x runs along its width, y along its height
-            Dim ix As Integer = getRelPos(x, "top", d.image, newImage)
-            Dim iy As Integer = getRelPos(y, "left", d.image, newImage)
+            Dim ix As Integer = getRelPos(d.x, "top", d.image, newImage)
+            Dim iy As Integer = getRelPos(d.y, "left", d.image, newImage)
             g.DrawImage(d.image, ix, iy)
         Next
         g.Dispose()

@@ -54,7 +54,7 @@ Module general
         ' returns Color.FromArgb(id)
 
 
-        Dim array() As String = rgb.Split(CChar(","))
+        Dim array() As String = rgb.Split(","c)
         ' Split on "255, 4, 10" leaves leading spaces, which CInt accepts. Fewer than three parts,
         ' or any value outside 0 to 255, throws.
         Return Color.FromArgb(CInt(array(0)), CInt(array(1)), CInt(array(2)))

@@ -12,11 +12,7 @@ Public Class Item
     End Sub
 
     Private Sub Item_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        Dim g As Graphics
-
-        g = e.Graphics
-
-        g.DrawRectangle(Pens.Red, New Rectangle(3, 3, 32, 32))
+        e.Graphics.DrawRectangle(Pens.Red, New Rectangle(3, 3, 32, 32))
     End Sub
 
     Public Sub New()

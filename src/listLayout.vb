@@ -52,9 +52,6 @@ Module listLayout
     ''' list is not taller, nothing changes.
     ''' </summary>
     Public Sub collapseItemList()
-
-        Dim item_list As ItemList = general.item_list
-
         While item_list.Height > item_list.last_height
             item_list.Height -= 1
         End While
@@ -63,8 +60,6 @@ Module listLayout
     End Sub
 
     Public Sub expandItemList()
-        Dim item_list As ItemList = general.item_list
-
         While item_list.Height < item_list.last_height
             item_list.Height += 1
         End While

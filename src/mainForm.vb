@@ -40,16 +40,14 @@ Public Class mainForm
         End If
 
         ' Only top-row digit keys. Their KeyCode names are "D0" to "D9", so Substring(1)
-        ' leaves the digit. Assigning a String to a Char keeps its first character.
+        ' leaves the digit. A String passed as a Char gives its first character.
         If (e.KeyValue >= Keys.D0 And e.KeyValue <= Keys.D9) Then
-            Dim tmp As Char = e.KeyCode.ToString().Substring(1)
-            searchText.updateString(tmp)
+            searchText.updateString(e.KeyCode.ToString().Substring(1))
         End If
 
         ' Letter keys. KeyCode names are single capitals, so Shift makes no difference.
         If (e.KeyValue >= Keys.A And e.KeyValue <= Keys.Z) Then
-            Dim tmp As Char = e.KeyCode.ToString()
-            searchText.updateString(tmp)
+            searchText.updateString(e.KeyCode.ToString())
         End If
 
         ' Refresh raises Paint, which redraws the updated search string.
