@@ -14,8 +14,6 @@ Partial Public Class ItemList
     Dim mouse_down_y As Integer
 #Region "Item Creation"
     Friend items As New ArrayList
-#End Region
-#Region "Item Creation"
     Private Sub ItemList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i As Integer = 0
         Dim new_item As Item

@@ -54,10 +54,10 @@ Module general
         ' returns Color.FromArgb(id)
 
 
-        Dim array() As String = rgb.Split(","c)
+        Dim parts() As String = rgb.Split(","c)
         ' Split on "255, 4, 10" leaves leading spaces, which CInt accepts. Fewer than three parts,
         ' or any value outside 0 to 255, throws.
-        Return Color.FromArgb(CInt(array(0)), CInt(array(1)), CInt(array(2)))
+        Return Color.FromArgb(CInt(parts(0)), CInt(parts(1)), CInt(parts(2)))
     End Function
 
     Friend Function getFontStyle(ByVal style As String) As FontStyle
